@@ -11,7 +11,7 @@ Module CreateD0
     Public Declare Function LU_Initialize Lib "LnkUtil.dll" Alias "#1" (ByVal pszProductName As String, ByVal nInitDB As Integer) As Integer
     Public Declare Function LU_Terminate Lib "LnkUtil.dll" Alias "#2" () As Integer
     Public Declare Function LU_CreateObjectFile Lib "LnkUtil.dll" Alias "#4" (ByVal pszFileName As String) As Integer
-    Public Declare Function LU_WriteSlotValue Lib "LnkUtil.dll" Alias "#5" (ByVal pszObjectName As String, ByVal pszSlotName As String, ByVal pszSlotValue As String, ByVal pszSlotUnits As String) As Integer
+    Public Declare Function LU_WriteSlotValue Lib "LnkUtil.dll" Alias "#5" (ByVal pszObjectName As String, ByVal pszSlotName As String, ByVal pszSlotValue As String, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal pszSlotUnits As String) As Integer
     Public Declare Function LU_CreateObject Lib "LnkUtil.dll" Alias "#3" (ByVal pszObjectName As String, ByVal pszParentObjName As String) As Integer
     Public Declare Function WriteListofSlots Lib "LnkUtil.dll" Alias "#7" (ByVal pszObjectName As String, ByVal pszSlotList As String) As Integer
     Public Declare Function WriteSlotListValue Lib "LnkUtil.dll" Alias "#6" (ByVal pszObjectName As String, ByVal pszSlotName As String, ByVal pszValueList As String) As Integer

@@ -78,9 +78,7 @@ Partial Module Main
         Catch ex1 As Exception
             Try
                 ' Oops, no instance is running. Start one...
-                Dim t As Type = Type.GetTypeFromProgID("Excel.Application", True)
-                m_App =
-                    DirectCast(Activator.CreateInstance(t), Microsoft.Office.Interop.Excel.Application)
+                m_App = CreateObject("Excel.Application")
 
             Catch ex2 As Exception
                 ' Oops, EXCEL is not available on this computer...
@@ -155,7 +153,9 @@ Partial Module Main
 
         ' Releasing the COM reference and then collecting lets the Excel process end once Quit has
         ' run.
-        System.Runtime.InteropServices.Marshal.FinalReleaseComObject(m_App)
+        If System.Runtime.InteropServices.Marshal.IsComObject(m_App) Then
+            System.Runtime.InteropServices.Marshal.FinalReleaseComObject(m_App)
+        End If
         GC.Collect()
         GC.WaitForPendingFinalizers()
 
@@ -208,6 +208,7 @@ Partial Module Main
                     ' loop.
                     If CreateD0.LU_WriteSlotValue(strObjectName, strSlotName, strSlotValue, strUnitID) = 0 Then
                         'Procees after each slot value is written
+                        AddToSpreadsheet(strObjectName, strSlotName, strSlotValue)
                     End If
                 End If
             End If

@@ -79,10 +79,10 @@ Public Class frmUsrAttrib
 
         End If
 
-        ' Only the exact "\UserAttributesCust.xlsm" suffix is stripped, e.g.
-        ' "C:\Data\UserAttributesCust.xlsm" gives "C:\Data"; any other file name leaves the full
-        ' file path.
-        strCustUserAttrPath = Replace(strCustUserAttrFile, "\UserAttributesCust.xlsm", "")
+        ' Only the exact suffix of the platform's separator and "UserAttributesCust.xlsm" is
+        ' stripped, e.g. "C:\Data\UserAttributesCust.xlsm" gives "C:\Data"; any other file name
+        ' leaves the full file path.
+        strCustUserAttrPath = Replace(strCustUserAttrFile, IO.Path.DirectorySeparatorChar & "UserAttributesCust.xlsm", "")
 
         Dim path As String = dlgUserAttribOpen.FileName
         Dim extension As String = System.IO.Path.GetExtension(path)
