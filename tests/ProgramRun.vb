@@ -16,6 +16,7 @@ Friend Class ProgramRun
     ' Set when a dialog was answered, so that the script waits until the program has gone on.
     Private answered As Boolean
     Private failure As Exception
+    Private script As Action(Of frmUsrAttrib)
 
     Public Sub New(ParamArray answers As String())
         For Each a In answers
@@ -25,38 +26,42 @@ Friend Class ProgramRun
 
     Public Sub Start(args As String(), Optional script As Action(Of frmUsrAttrib) = Nothing)
         failure = Nothing
-        Dim ui As New Thread(Sub()
-                                 Try
-                                     Dim dialogs As New System.Windows.Forms.Timer() With {.Interval = 50}
-                                     AddHandler dialogs.Tick, AddressOf AnswerDialogs
-                                     Dim scripted As New System.Windows.Forms.Timer() With {.Interval = 50}
-                                     AddHandler scripted.Tick, Sub()
-                                                                   Dim form = Application.OpenForms.OfType(Of frmUsrAttrib)().FirstOrDefault(Function(f) f.Visible AndAlso Not f.IsDisposed)
-                                                                   If answered Then answered = False : Return
-                                                                   If form Is Nothing OrElse Application.OpenForms.Cast(Of Form)().Any(Function(f) f.Modal) Then Return
-                                                                   scripted.Stop()
-                                                                   MainFormSeen = True
-                                                                   Try
-                                                                       If script IsNot Nothing Then script(form)
-                                                                   Catch ex As Exception
-                                                                       failure = ex
-                                                                   End Try
-                                                                   If Not form.IsDisposed Then form.Close()
-                                                               End Sub
-                                     dialogs.Start()
-                                     scripted.Start()
-                                     Call GetType(frmUsrAttrib).Assembly.EntryPoint.Invoke(Nothing, New Object() {args})
-                                     dialogs.Dispose()
-                                     scripted.Dispose()
-                                 Catch ex As Exception
-                                     If failure Is Nothing Then failure = ex
-                                 End Try
-                             End Sub)
+        Me.script = script
+        Dim ui As New Thread(Sub() RunProgram(args))
         ui.IsBackground = True
         ui.SetApartmentState(ApartmentState.STA)
         ui.Start()
         If Not ui.Join(TimeSpan.FromSeconds(60)) Then Throw New TimeoutException("The program did not close.")
         If failure IsNot Nothing Then Throw New Exception("The program failed.", failure)
+    End Sub
+
+    ' Runs on the UI thread: both timers tick inside the program's message loops, modal ones too.
+    Private Sub RunProgram(args As String())
+        Try
+            Using dialogs As New System.Windows.Forms.Timer() With {.Interval = 50}, scripted As New System.Windows.Forms.Timer() With {.Interval = 50}
+                AddHandler dialogs.Tick, AddressOf AnswerDialogs
+                AddHandler scripted.Tick, AddressOf RunScript
+                dialogs.Start()
+                scripted.Start()
+                Call GetType(frmUsrAttrib).Assembly.EntryPoint.Invoke(Nothing, New Object() {args})
+            End Using
+        Catch ex As Exception
+            failure = If(failure, ex)
+        End Try
+    End Sub
+
+    Private Sub RunScript(sender As Object, e As EventArgs)
+        If answered Then answered = False : Return
+        Dim form = Application.OpenForms.OfType(Of frmUsrAttrib)().FirstOrDefault(Function(f) f.Visible AndAlso Not f.IsDisposed)
+        If form Is Nothing OrElse Application.OpenForms.Cast(Of Form)().Any(Function(f) f.Modal) Then Return
+        CType(sender, System.Windows.Forms.Timer).Stop()
+        MainFormSeen = True
+        Try
+            script?.Invoke(form)
+        Catch ex As Exception
+            failure = ex
+        End Try
+        If Not form.IsDisposed Then form.Close()
     End Sub
 
     Private Sub AnswerDialogs(sender As Object, e As EventArgs)
