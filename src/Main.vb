@@ -71,14 +71,19 @@ Partial Module Main
         stepvalue = 0
         UpdateProgressIndicator()
 
+        ' Set only when this compile starts Excel itself, so a running Excel that the user works
+        ' in is not quit.
+        Dim blnExcelStarted As Boolean = False
+
         Try
             ' This attaches to a running Excel if there is one, and otherwise starts a new
-            ' instance. The Quit call at the end closes whichever instance was used.
+            ' instance. The Quit call at the end closes only an instance started here.
             m_App = DirectCast(System.Runtime.InteropServices.Marshal.GetActiveObject("Excel.Application"), Microsoft.Office.Interop.Excel.Application)
         Catch ex1 As Exception
             Try
                 ' Oops, no instance is running. Start one...
                 m_App = CreateObject("Excel.Application")
+                blnExcelStarted = True
 
             Catch ex2 As Exception
                 ' Oops, EXCEL is not available on this computer...
@@ -101,7 +106,7 @@ Partial Module Main
 
         If g_bErrorFlag Then
             frmUsrAttrib.tbStatus.Text = g_strErrorMsg
-            Return
+            GoTo ReleaseExcel
         End If
 
         'Get the Slot cross references  from "SPREAD" sheet in UserAttributesCust_Rules.xlsx
@@ -109,7 +114,7 @@ Partial Module Main
 
         If g_bErrorFlag Then
             frmUsrAttrib.tbStatus.Text = g_strErrorMsg
-            Return
+            GoTo ReleaseExcel
         End If
 
         Dim blnHypospreadFileNotOpen As Boolean = False
@@ -118,7 +123,7 @@ Partial Module Main
 
         If g_bErrorFlag Then
             frmUsrAttrib.tbStatus.Text = g_strErrorMsg
-            Return
+            GoTo ReleaseExcel
         End If
 
 
@@ -127,7 +132,7 @@ Partial Module Main
 
         If g_bErrorFlag Then
             frmUsrAttrib.tbStatus.Text = g_strErrorMsg
-            Return
+            GoTo ReleaseExcel
         End If
 
         frmUsrAttrib.tbStatus.Text = "Compile Successful"
@@ -147,7 +152,8 @@ Partial Module Main
 
         frmUsrAttrib.tbStatus.Text = "Quit Application or" + vbCrLf + "Modify UserAttributesCust.xlsm and Recompile"
 
-        If m_App IsNot Nothing Then
+ReleaseExcel:
+        If blnExcelStarted Then
             m_App.Quit()
         End If
 
@@ -876,10 +882,11 @@ ErrorGettingSpreadsheetXRef:
             End If
 SkipThisSlot:
         Next
+        Exit Sub
 
-' Normal completion also falls through to this label. A runtime error ends the sub without setting
-' g_bErrorFlag.
 ErrorAddingToSpreadsheet:
+        g_bErrorFlag = True
+        g_strErrorMsg = "Compile Terminated: Error in processing UserAttributesCust.xlsm" + vbCrLf
         Exit Sub
     End Sub
     ''' <summary>

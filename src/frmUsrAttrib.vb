@@ -106,8 +106,8 @@ Public Class frmUsrAttrib
                 cmdCompile.Enabled = True
                 tbStatus.Text = "Click Compile after customizing the UserAttributesCust.xlsm file. " & vbCrLf & "(Ensure that the Excel is closed before compiling)"
             End If
-        Else
-            ' Wrong File Selected
+        ElseIf Not path = "" Then
+            ' Wrong File Selected; a cancelled dialog leaves the path empty and shows nothing.
             MessageBox.Show("Click the Open UserAttributesCust.xlsm Button to Select the Correct File.", "Wrong File Selection", System.Windows.Forms.MessageBoxButtons.OK)
 
         End If
@@ -164,15 +164,15 @@ Public Class frmUsrAttrib
 
             If My.Computer.FileSystem.FileExists(CompiledipuserFile) Then
 
-                If My.Computer.FileSystem.FileExists(CompiledmetuserFile) Then
-
-                    Try
-                        My.Computer.FileSystem.DeleteFile(CompiledipuserFile)
+                Try
+                    My.Computer.FileSystem.DeleteFile(CompiledipuserFile)
+                    If My.Computer.FileSystem.FileExists(CompiledmetuserFile) Then
                         My.Computer.FileSystem.DeleteFile(CompiledmetuserFile)
-                    Catch ex As Exception
-                    End Try
-
-                End If
+                    End If
+                Catch ex As Exception
+                    tbStatus.Text = ex.Message
+                    Return
+                End Try
 
                 cmdCompile.Enabled = False
                 tbStatus.Text = "Compiled Custom User Attribute Files Deleted." & vbCrLf & "Select & Open the UserAttributesCust.xlsm File for Editing or" & vbCrLf & "Quit Application"
@@ -195,8 +195,7 @@ Public Class frmUsrAttrib
         g_strErrorMsg = ""
 
 
-        ' The first click only creates and initialises the help object; the display branch runs on
-        ' later clicks.
+        ' The first click creates and initialises the help object; every click shows the topic.
         If _help Is Nothing Then
 
             _help = New EEHelp()
@@ -205,20 +204,18 @@ Public Class frmUsrAttrib
                 _help.InitHTMLHelp(strHelpFileBase)
             End If
 
-        Else
-
-            Try
-
-                Dim helpFile As String = String.Format("file:///{0}#cshid={1}", strHelpFile, Help_ID)
-                _help.DisplayHTMLHelp(helpFile)
-
-            Catch ex As Exception
-
-                MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-
-            End Try
-
         End If
+
+        Try
+
+            Dim helpFile As String = String.Format("file:///{0}#cshid={1}", strHelpFile, Help_ID)
+            _help.DisplayHTMLHelp(helpFile)
+
+        Catch ex As Exception
+
+            MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+
+        End Try
 
 
     End Sub

@@ -28,12 +28,8 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub Help_FirstClickInitialises_LaterClicksDisplayTheTopic()
-        Dim output = CaptureOutput(Sub(form)
-                                       ClickHelp(form)
-                                       ClickHelp(form)
-                                   End Sub)
-        ' The first click only initialises, so the topic shows once.
+    Public Sub Help_FirstClickDisplaysTheTopic()
+        Dim output = CaptureOutput(Sub(form) ClickHelp(form))
         Assert.Equal("file:///help\Icarus.htm#cshid=1001" & Environment.NewLine, output)
     End Sub
 
@@ -49,7 +45,7 @@ Public Class StartTests
                                        help.DisplayHTMLHelp("after quit")
                                    End Sub)
         Assert.True(closed)
-        Assert.Equal("", output)
+        Assert.Equal("file:///help\Icarus.htm#cshid=1001" & Environment.NewLine, output)
     End Sub
 
     Private Shared Sub ClickHelp(form As frmUsrAttrib)

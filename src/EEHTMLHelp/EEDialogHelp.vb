@@ -68,6 +68,7 @@ Public Class EEHelp
             If Not objUsrRegKey Is Nothing Then
                 ' If the value is absent, Nothing is passed on as the extractor path.
                 htmlHelpExtractorPath = objUsrRegKey.GetValue("HtmlHelpExtractor")
+                objUsrRegKey.Close()
                 objUsrRegKey = Nothing
                 htmlHelpMan.HtmlHelpInitWrap(HelpVersioning.EE_ACCE_APP_NAME, HelpVersioning.EE_APP_EXTERNAL_VERSION,
                                             HelpVersioning.EE_APP_INTERNAL_VERSION, strFileName,
