@@ -802,7 +802,7 @@ ErrorGettingSpreadsheetXRef:
     ''' the combined Row Num and written under the cross-reference's column-2 value.
     ''' </summary>
     Public Sub AddToSpreadsheet(ByRef strObjectName As String, ByRef strSlotName As String, ByRef strSlotValue As String)
-        Dim i, iXRefStart, iOldIntAttributeVal, iNewValue As Integer
+        Dim i, iXRefEnd, iOldIntAttributeVal, iNewValue As Integer
         Dim col As New Collection
         Dim strHyspreadAttrib As String
         Dim strHyspreadAttribNum As String
@@ -811,12 +811,12 @@ ErrorGettingSpreadsheetXRef:
         Dim jj, iStrIndex, iSplitTotal As Integer
 
         ' UBound with no dimension argument gives the last row index of the first dimension.
-        iXRefStart = UBound(ArrSpreadXRef)
+        iXRefEnd = UBound(ArrSpreadXRef)
 
         On Error GoTo ErrorAddingToSpreadsheet
 
         'Get Each Row When Object Name Matches
-        For i = 0 To iXRefStart
+        For i = 0 To iXRefEnd
             If StrComp(strObjectName, ArrSpreadXRef(i, 1), CompareMethod.Text) = 0 Then
                 col.Add(i)
             End If
@@ -895,7 +895,7 @@ ErrorAddingToSpreadsheet:
     ''' </summary>
     Public Sub CheckDuplicateValues()
         Dim i, u, j, k As Integer
-        Dim strRowNumber, strNewNumber As String
+        Dim strRowNumber, strObjectName As String
 
         Dim DT As New DataTable("User Attribute File Errors")
         ' Create three typed columns in the DataTable.
@@ -914,19 +914,18 @@ ErrorAddingToSpreadsheet:
         u = j - 1
         For i = 0 To u
             strRowNumber = ""
-            strNewNumber = ""
+            strObjectName = ""
             If Arr_IP_SpecificComp(i, 1) IsNot Nothing Then
                 For j = (i + 1) To (u)
                     If Arr_IP_SpecificComp(j, 1) IsNot Nothing Then
                         strRowNumber = Arr_IP_SpecificComp(j, 5)
-                        strNewNumber = Arr_IP_SpecificComp(j, 0)
+                        strObjectName = Arr_IP_SpecificComp(j, 0)
 
                         ' Within the Specific arrays, a match counts only when the component in
-                        ' column 0 is also the same. The report shows the later row (j). The
-                        ' variable strNewNumber holds the component code here.
+                        ' column 0 is also the same. The report shows the later row (j).
                         If Arr_IP_SpecificComp(j, 1) = Arr_IP_SpecificComp(i, 1) Then
                             If Arr_IP_SpecificComp(j, 0) = Arr_IP_SpecificComp(i, 0) Then
-                                DT.Rows.Add(strRowNumber, strNewNumber, "Duplicate Internal Name")
+                                DT.Rows.Add(strRowNumber, strObjectName, "Duplicate Internal Name")
                             End If
                         End If
                         ' Blank cells compare equal. Two rows on the same component that both
@@ -934,12 +933,12 @@ ErrorAddingToSpreadsheet:
                         ' duplicates.
                         If Arr_IP_SpecificComp(j, 3) = Arr_IP_SpecificComp(i, 3) Then
                             If Arr_IP_SpecificComp(j, 0) = Arr_IP_SpecificComp(i, 0) Then
-                                DT.Rows.Add(strRowNumber, strNewNumber, "Duplicate New Number")
+                                DT.Rows.Add(strRowNumber, strObjectName, "Duplicate New Number")
                             End If
                         End If
                         If Arr_IP_SpecificComp(j, 4) = Arr_IP_SpecificComp(i, 4) Then
                             If Arr_IP_SpecificComp(j, 0) = Arr_IP_SpecificComp(i, 0) Then
-                                DT.Rows.Add(strRowNumber, strNewNumber, "Duplicate Row Number")
+                                DT.Rows.Add(strRowNumber, strObjectName, "Duplicate Row Number")
                             End If
                         End If
                     End If
@@ -957,12 +956,12 @@ ErrorAddingToSpreadsheet:
 
         For i = 0 To u
             strRowNumber = ""
-            strNewNumber = ""
+            strObjectName = ""
             If Arr_MET_SpecificComp(i, 1) IsNot Nothing Then
                 For j = (i + 1) To (u)
                     If Arr_MET_SpecificComp(j, 1) IsNot Nothing Then
                         strRowNumber = Arr_MET_SpecificComp(j, 5)
-                        strNewNumber = Arr_MET_SpecificComp(j, 0)
+                        strObjectName = Arr_MET_SpecificComp(j, 0)
 
                         If Arr_MET_SpecificComp(j, 1) = Arr_MET_SpecificComp(i, 1) Then
                             If Arr_MET_SpecificComp(j, 0) = Arr_MET_SpecificComp(i, 0) Then
@@ -970,7 +969,7 @@ ErrorAddingToSpreadsheet:
                                 ' that are both "BOTH" also sit in the IP arrays, where they are
                                 ' compared without this exemption.
                                 If Arr_MET_SpecificComp(i, 6) <> "BOTH" And Arr_MET_SpecificComp(j, 6) <> "BOTH" Then
-                                    DT.Rows.Add(strRowNumber, strNewNumber, "Duplicate Internal Name")
+                                    DT.Rows.Add(strRowNumber, strObjectName, "Duplicate Internal Name")
 
                                 End If
                             End If
@@ -978,14 +977,14 @@ ErrorAddingToSpreadsheet:
                         If Arr_MET_SpecificComp(j, 3) = Arr_MET_SpecificComp(i, 3) Then
                             If Arr_MET_SpecificComp(j, 0) = Arr_MET_SpecificComp(i, 0) Then
                                 If Arr_MET_SpecificComp(i, 6) <> "BOTH" And Arr_MET_SpecificComp(j, 6) <> "BOTH" Then
-                                    DT.Rows.Add(strRowNumber, strNewNumber, "Duplicate New Number")
+                                    DT.Rows.Add(strRowNumber, strObjectName, "Duplicate New Number")
                                 End If
                             End If
                         End If
                         If Arr_MET_SpecificComp(j, 4) = Arr_MET_SpecificComp(i, 4) Then
                             If Arr_MET_SpecificComp(j, 0) = Arr_MET_SpecificComp(i, 0) Then
                                 If Arr_MET_SpecificComp(i, 6) <> "BOTH" And Arr_MET_SpecificComp(j, 6) <> "BOTH" Then
-                                    DT.Rows.Add(strRowNumber, strNewNumber, "Duplicate Row Number")
+                                    DT.Rows.Add(strRowNumber, strObjectName, "Duplicate Row Number")
                                 End If
                             End If
                         End If
@@ -1002,23 +1001,23 @@ ErrorAddingToSpreadsheet:
         u = j - 1
         For i = 0 To u
             strRowNumber = ""
-            strNewNumber = ""
+            strObjectName = ""
             If Arr_IP_AllComp(i, 1) IsNot Nothing Then
                 For j = (i + 1) To (u)
                     If Arr_IP_AllComp(j, 1) IsNot Nothing Then
                         strRowNumber = Arr_IP_AllComp(j, 5)
-                        strNewNumber = Arr_IP_AllComp(j, 0)
+                        strObjectName = Arr_IP_AllComp(j, 0)
 
                         ' Every row in the All arrays applies to all components, so any match
                         ' between two All rows counts, whatever the component.
                         If Arr_IP_AllComp(j, 1) = Arr_IP_AllComp(i, 1) Then
-                            DT.Rows.Add(strRowNumber, strNewNumber, "Duplicate Internal Name")
+                            DT.Rows.Add(strRowNumber, strObjectName, "Duplicate Internal Name")
                         End If
                         If Arr_IP_AllComp(j, 3) = Arr_IP_AllComp(i, 3) Then
-                            DT.Rows.Add(strRowNumber, strNewNumber, "Duplicate New Number")
+                            DT.Rows.Add(strRowNumber, strObjectName, "Duplicate New Number")
                         End If
                         If Arr_IP_AllComp(j, 4) = Arr_IP_AllComp(i, 4) Then
-                            DT.Rows.Add(strRowNumber, strNewNumber, "Duplicate Row Number")
+                            DT.Rows.Add(strRowNumber, strObjectName, "Duplicate Row Number")
                         End If
                     End If
                 Next
@@ -1027,16 +1026,16 @@ ErrorAddingToSpreadsheet:
                 For k = 0 To (Arr_IP_SpecificComp.Length / 7) - 1
                     If Arr_IP_SpecificComp(k, 1) IsNot Nothing Then
                         strRowNumber = Arr_IP_SpecificComp(k, 5)
-                        strNewNumber = Arr_IP_SpecificComp(k, 0)
+                        strObjectName = Arr_IP_SpecificComp(k, 0)
 
                         If Arr_IP_AllComp(i, 1) = Arr_IP_SpecificComp(k, 1) Then
-                            DT.Rows.Add(strRowNumber, strNewNumber, "Duplicate Internal Name")
+                            DT.Rows.Add(strRowNumber, strObjectName, "Duplicate Internal Name")
                         End If
                         If Arr_IP_AllComp(i, 3) = Arr_IP_SpecificComp(k, 3) Then
-                            DT.Rows.Add(strRowNumber, strNewNumber, "Duplicate New Number")
+                            DT.Rows.Add(strRowNumber, strObjectName, "Duplicate New Number")
                         End If
                         If Arr_IP_AllComp(i, 4) = Arr_IP_SpecificComp(k, 4) Then
-                            DT.Rows.Add(strRowNumber, strNewNumber, "Duplicate Row Number")
+                            DT.Rows.Add(strRowNumber, strObjectName, "Duplicate Row Number")
                         End If
                     End If
                 Next
@@ -1051,26 +1050,26 @@ ErrorAddingToSpreadsheet:
         u = j - 1
         For i = 0 To u
             strRowNumber = ""
-            strNewNumber = ""
+            strObjectName = ""
             If Arr_MET_AllComp(i, 1) IsNot Nothing Then
                 For j = (i + 1) To (u)
                     If Arr_MET_AllComp(j, 1) IsNot Nothing Then
                         strRowNumber = Arr_MET_AllComp(j, 5)
-                        strNewNumber = Arr_MET_AllComp(j, 0)
+                        strObjectName = Arr_MET_AllComp(j, 0)
 
                         If Arr_MET_AllComp(j, 1) = Arr_MET_AllComp(i, 1) Then
                             If Arr_MET_AllComp(i, 6) <> "BOTH" And Arr_MET_AllComp(j, 6) <> "BOTH" Then
-                                DT.Rows.Add(strRowNumber, strNewNumber, "Duplicate Internal Name")
+                                DT.Rows.Add(strRowNumber, strObjectName, "Duplicate Internal Name")
                             End If
                         End If
                         If Arr_MET_AllComp(j, 3) = Arr_MET_AllComp(i, 3) Then
                             If Arr_MET_AllComp(i, 6) <> "BOTH" And Arr_MET_AllComp(j, 6) <> "BOTH" Then
-                                DT.Rows.Add(strRowNumber, strNewNumber, "Duplicate New Number")
+                                DT.Rows.Add(strRowNumber, strObjectName, "Duplicate New Number")
                             End If
                         End If
                         If Arr_MET_AllComp(j, 4) = Arr_MET_AllComp(i, 4) Then
                             If Arr_MET_AllComp(i, 6) <> "BOTH" And Arr_MET_AllComp(j, 6) <> "BOTH" Then
-                                DT.Rows.Add(strRowNumber, strNewNumber, "Duplicate Row Number")
+                                DT.Rows.Add(strRowNumber, strObjectName, "Duplicate Row Number")
                             End If
                         End If
                     End If
@@ -1081,21 +1080,21 @@ ErrorAddingToSpreadsheet:
                 For k = 0 To (Arr_MET_SpecificComp.Length / 7) - 1
                     If Arr_MET_SpecificComp(k, 1) IsNot Nothing Then
                         strRowNumber = Arr_MET_SpecificComp(k, 5)
-                        strNewNumber = Arr_MET_SpecificComp(k, 0)
+                        strObjectName = Arr_MET_SpecificComp(k, 0)
 
                         If Arr_MET_AllComp(i, 1) = Arr_MET_SpecificComp(k, 1) Then
                             If Arr_MET_AllComp(i, 6) <> "BOTH" And Arr_MET_SpecificComp(k, 6) <> "BOTH" Then
-                                DT.Rows.Add(strRowNumber, strNewNumber, "Duplicate Internal Name")
+                                DT.Rows.Add(strRowNumber, strObjectName, "Duplicate Internal Name")
                             End If
                         End If
                         If Arr_MET_AllComp(i, 3) = Arr_MET_SpecificComp(k, 3) Then
                             If Arr_MET_AllComp(i, 6) <> "BOTH" And Arr_MET_SpecificComp(k, 6) <> "BOTH" Then
-                                DT.Rows.Add(strRowNumber, strNewNumber, "Duplicate New Number")
+                                DT.Rows.Add(strRowNumber, strObjectName, "Duplicate New Number")
                             End If
                         End If
                         If Arr_MET_AllComp(i, 4) = Arr_MET_SpecificComp(k, 4) Then
                             If Arr_MET_AllComp(i, 6) <> "BOTH" And Arr_MET_SpecificComp(k, 6) <> "BOTH" Then
-                                DT.Rows.Add(strRowNumber, strNewNumber, "Duplicate Row Number")
+                                DT.Rows.Add(strRowNumber, strObjectName, "Duplicate Row Number")
                             End If
                         End If
                     End If
