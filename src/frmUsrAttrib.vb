@@ -140,7 +140,7 @@ Public Class frmUsrAttrib
     End Sub
 
     Private Sub cmdDelete_Click(sender As Object, e As EventArgs) Handles cmdDelete.Click
-        Dim rFilesExist As Microsoft.VisualBasic.MsgBoxResult
+        Dim rConfirmDelete As Microsoft.VisualBasic.MsgBoxResult
         Dim CompiledipuserFile As String
         Dim CompiledmetuserFile As String
 
@@ -155,11 +155,11 @@ Public Class frmUsrAttrib
         ' is not moved.
         Using New Centered_MessageBox(Me)
 
-            rFilesExist = MessageBox.Show("Are you sure you want to permanently delete the compiled custom user attribute files?", "Delete Files", System.Windows.Forms.MessageBoxButtons.YesNo)
+            rConfirmDelete = MessageBox.Show("Are you sure you want to permanently delete the compiled custom user attribute files?", "Delete Files", System.Windows.Forms.MessageBoxButtons.YesNo)
 
         End Using
 
-        If rFilesExist = vbYes Then
+        If rConfirmDelete = vbYes Then
 
 
             If My.Computer.FileSystem.FileExists(CompiledipuserFile) Then
